@@ -43,6 +43,15 @@ Friend Class Dia_見積検索
     End Property
 
     ''' <summary>
+    ''' True when the last search found no quote.
+    ''' </summary>
+    Friend ReadOnly Property NoData() As Boolean
+        Get
+            Return m_NoData
+        End Get
+    End Property
+
+    ''' <summary>
     ''' Values are the grid column indexes set in the designer.
     ''' </summary>
     Private Enum en明細Col As Integer
@@ -61,6 +70,7 @@ Friend Class Dia_見積検索
     Private m_見積No As Long = 0
     Private m_Sort As Integer = 0
     Private m_確定 As Boolean = False
+    Private m_NoData As Boolean = False
 
     '----------------------------------------------------
     '   ローカル 構造体
@@ -306,8 +316,8 @@ Friend Class Dia_見積検索
                 spd_明細.ActiveSheet.Cells(cnt, en明細Col.見積日付).Value = CDate(Format(Val(dr_temp("見積日付").ToString), "0000/00/00")).ToString("yy/MM/dd")
                 spd_明細.ActiveSheet.Cells(cnt, en明細Col.得意先名).Value = dr_temp("得意先名").ToString
                 spd_明細.ActiveSheet.Cells(cnt, en明細Col.見積金額).Value = dr_temp("合計金額").ToString
-                spd_明細.ActiveSheet.Cells(cnt, en明細Col.作成者).Value = m_clsICF.ValEx(dr_temp("見積担当者名").ToString)
-                spd_明細.ActiveSheet.Cells(cnt, en明細Col.見積区分).Value = m_clsICF.ValEx(dr_temp("見積区分名").ToString)
+                spd_明細.ActiveSheet.Cells(cnt, en明細Col.作成者).Value = dr_temp("見積担当者名").ToString
+                spd_明細.ActiveSheet.Cells(cnt, en明細Col.見積区分).Value = dr_temp("見積区分名").ToString
 
                 dr_temp = Nothing
                 cnt = cnt + 1
@@ -345,7 +355,7 @@ Friend Class Dia_見積検索
                     txt_条件.Focus()
                 Else
 
-                    Get_見積一覧(txt_条件.Text)
+                    m_NoData = Not Get_見積一覧(txt_条件.Text)
                 End If
             End If
         End If

@@ -106,6 +106,7 @@ Public Class EstimateSerch
         m_見積No = frmDialog.見積No
         ' The results are copied after the modal form closes and before it is disposed.
         m_確定 = frmDialog.確定
+        m_NoData = frmDialog.NoData
 
         'フォーム開放
         frmDialog.Dispose()

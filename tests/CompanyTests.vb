@@ -1,0 +1,66 @@
+Public Class CompanyTests
+
+    Private Shared Function Company(ByVal 会社CD As Integer) As cls_Company
+        Dim c As New cls_Company
+        c.ConectionString = ConnectionString
+        Assert.True(c.READ(会社CD))
+        Return c
+    End Function
+
+    <Fact>
+    Public Sub ReadLoadsTheCompany()
+        Dim c As cls_Company = Company(1)
+        Assert.Equal({"テスト商事", "03-1234-5678", "info@example.com", "test-img/"}, {c.会社名, c.TEL, c.MAIL, c.IMG_PATH})
+        Assert.Equal({9L, 18L, 1000000L}, {c.開始時間, c.終了時間, c.目標金額})
+        Assert.Equal(Color.Red.ToArgb, c.指名COLOR.ToArgb)
+        Assert.True(c.動作条件(cls_Company.条件.金額丸め))
+        Assert.Equal(10, c.条件値(cls_Company.条件.金額丸め))
+        Assert.True(Directory.Exists(c.画像PATH(cls_Company.En画像PATH.PATHロゴ)))
+        Assert.True(Directory.Exists(c.画像PATH(cls_Company.En画像PATH.PATH会社印)))
+    End Sub
+
+    <Fact>
+    Public Sub ImagesAreTheFilesPresentAtRead()
+        ' Each path that cls_Company builds is one name on Linux, where "\" is a plain character.
+        Dim logo As String = "test-img/" & "IMG\会社\ロゴIMG\" & "logo.png"
+        Directory.CreateDirectory("test-img")
+        Using bmp As New Bitmap(1, 1)
+            bmp.Save(logo, Imaging.ImageFormat.Png)
+        End Using
+        Dim c As cls_Company = Company(1)
+        Assert.Equal(logo, c.画像PATH(cls_Company.En画像PATH.PATH_FileName_ロゴ))
+        Assert.NotNull(c.会社画像(cls_Company.En画像.PATHロゴ))
+        Assert.Equal("", c.画像PATH(cls_Company.En画像PATH.PATH_FileName_会社印))
+        Assert.Null(c.会社画像(cls_Company.En画像.PATH会社印))
+    End Sub
+
+    <Fact>
+    Public Sub FiscalYearStartsInTheStartMonth()
+        Assert.Equal(Now.Year, Company(2).Get_年度())
+        Assert.Equal(Now.Year - 1, Company(3).Get_年度())
+    End Sub
+
+    <Fact>
+    Public Sub NumberingCountsUpPerKind()
+        Dim c As cls_Company = Company(1)
+        Assert.Equal(1, c.Get_発番(2030, cls_Company.発番種類.見積))
+        Assert.Equal(2, c.Get_発番(2030, cls_Company.発番種類.見積))
+        Assert.Equal(1, c.Get_発番(2030, cls_Company.発番種類.売上))
+        Assert.Equal(42, c.Get_発番(2000, cls_Company.発番種類.見積))
+    End Sub
+
+    <Fact>
+    Public Sub ReadWithoutServerFails()
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        listener.Stop()
+        Dim c As New cls_Company
+        c.ConectionString = "Data Source=127.0.0.1," & port & ";User ID=test;Password=test;Connect Timeout=2"
+        Dim result As Boolean = True
+        Dim messages As List(Of String) = Run(Sub() result = c.READ(1))
+        Assert.StartsWith("会社情報の取得に失敗しました", messages(0))
+        Assert.False(result)
+    End Sub
+
+End Class
