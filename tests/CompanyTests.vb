@@ -51,12 +51,8 @@ Public Class CompanyTests
 
     <Fact>
     Public Sub ReadWithoutServerFails()
-        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        listener.Start()
-        Dim port As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
-        listener.Stop()
         Dim c As New cls_Company
-        c.ConectionString = "Data Source=127.0.0.1," & port & ";User ID=test;Password=test;Connect Timeout=2"
+        c.ConectionString = "Data Source=127.0.0.1," & FreePort() & ";User ID=test;Password=test;Connect Timeout=2"
         Dim result As Boolean = True
         Dim messages As List(Of String) = Run(Sub() result = c.READ(1))
         Assert.StartsWith("会社情報の取得に失敗しました", messages(0))

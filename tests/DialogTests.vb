@@ -1,7 +1,5 @@
 Public Class DialogTests
 
-    Private Shared ReadOnly NoRows As String() = {}
-
     <Fact>
     Public Sub MissingConnectionStringShowsMessage()
         Dim dialog As New EstimateSerch
@@ -112,6 +110,17 @@ Public Class DialogTests
                                                          If key = Keys.None Then Click(f, "btn_閉じる") Else Press(f, key)
                                                      End Sub, messages)
         Assert.Empty(messages)
+        Assert.False(dialog.確定)
+    End Sub
+
+    <Fact>
+    Public Sub UnreachableServerGivesMessagesAndNoData()
+        Dim dialog As New EstimateSerch
+        dialog.ConnectionString = "Data Source=127.0.0.1," & FreePort() & ";User ID=test;Password=test;Connect Timeout=2"
+        dialog.会社CD = 1
+        Dim messages As List(Of String) = Run(AddressOf dialog.ShowDialog, Sub(f) Click(f, "btn_閉じる"))
+        Assert.Equal({"会社情報の取得に失敗しました", "動作条件情報の取得に失敗しました", "データの取得に失敗しました"}, messages.Select(Function(m) m.Split("。"c)(0)))
+        Assert.True(dialog.NoData)
         Assert.False(dialog.確定)
     End Sub
 

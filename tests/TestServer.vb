@@ -16,15 +16,19 @@ Module TestServer
         End Get
     End Property
 
+    Public Function FreePort() As Integer
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        FreePort = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        listener.Stop()
+    End Function
+
     Private Sub Start()
         Dim root As String = AppDomain.CurrentDomain.BaseDirectory
         Do Until File.Exists(Path.Combine(root, "src", "Schema.sql"))
             root = Path.GetDirectoryName(root)
         Loop
-        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        listener.Start()
-        Dim port As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
-        listener.Stop()
+        Dim port As Integer = FreePort()
         Dim server As String = Path.Combine(root, "stubs", "SqlServer", "bin", "Debug", "net10.0", "SqlServer.dll")
         Dim args As String = String.Join(" ", {server, port.ToString, Path.GetTempFileName(), Path.Combine(root, "src", "Schema.sql"), Path.Combine(root, "tests", "Data.sql")}.Select(Function(a) """" & a & """"))
         Dim p As Process = Process.Start(New ProcessStartInfo("dotnet", args) With {.UseShellExecute = False})
@@ -65,8 +69,10 @@ Module TestServer
             End Sub
         AddHandler actor.Tick,
             Sub()
-                Dim dialog As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Name = "Dia_見積検索" AndAlso f.Visible)
-                If dialog IsNot Nothing AndAlso act IsNot Nothing Then
+                ' A dialog whose Load shows messages is visible before Load ends: act after them.
+                Dim forms As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
+                Dim dialog As Form = forms.FirstOrDefault(Function(f) f.Name = "Dia_見積検索" AndAlso f.Visible)
+                If dialog IsNot Nothing AndAlso act IsNot Nothing AndAlso Not forms.Any(Function(f) f.GetType().Name = "MessageBoxForm") Then
                     actor.Stop()
                     actedAt = Now
                     act(dialog)
