@@ -1,3 +1,4 @@
+<Collection("Server")>
 Public Class CompanyTests
 
     Private Shared Function Company(ByVal 会社CD As Integer) As cls_Company

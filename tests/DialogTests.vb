@@ -1,3 +1,4 @@
+<Collection("Server")>
 Public Class DialogTests
 
     <Fact>

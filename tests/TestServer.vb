@@ -1,5 +1,19 @@
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
+' All tests share one stand-in, stopped when they end.
+<CollectionDefinition("Server")>
+Public Class ServerCollection
+    Implements ICollectionFixture(Of ServerFixture)
+End Class
+
+Public Class ServerFixture
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        StopServer()
+    End Sub
+End Class
+
 ''' <summary>
 ''' Starts the SQL Server stand-in once for all tests, on a free loopback port, with src/Schema.sql
 ''' and tests/Data.sql on a new database file, and stops it when the tests end. Runs the library's
@@ -8,6 +22,8 @@
 Module TestServer
 
     Private m_ConnectionString As String
+    Private m_Server As Process
+    Private m_Database As String
 
     Public ReadOnly Property ConnectionString As String
         Get
@@ -15,6 +31,13 @@ Module TestServer
             Return m_ConnectionString
         End Get
     End Property
+
+    Public Sub StopServer()
+        If m_Server Is Nothing Then Return
+        m_Server.Kill()
+        m_Server.WaitForExit()
+        File.Delete(m_Database)
+    End Sub
 
     Public Function FreePort() As Integer
         Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
@@ -30,9 +53,9 @@ Module TestServer
         Loop
         Dim port As Integer = FreePort()
         Dim server As String = Path.Combine(root, "stubs", "SqlServer", "bin", "Debug", "net10.0", "SqlServer.dll")
-        Dim args As String = String.Join(" ", {server, port.ToString, Path.GetTempFileName(), Path.Combine(root, "src", "Schema.sql"), Path.Combine(root, "tests", "Data.sql")}.Select(Function(a) """" & a & """"))
-        Dim p As Process = Process.Start(New ProcessStartInfo("dotnet", args) With {.UseShellExecute = False})
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() p.Kill()
+        m_Database = Path.GetTempFileName()
+        Dim args As String = String.Join(" ", {server, port.ToString, m_Database, Path.Combine(root, "src", "Schema.sql"), Path.Combine(root, "tests", "Data.sql")}.Select(Function(a) """" & a & """"))
+        m_Server = Process.Start(New ProcessStartInfo("dotnet", args) With {.UseShellExecute = False})
         For i As Integer = 1 To 150
             Try
                 Using c As New Net.Sockets.TcpClient("127.0.0.1", port)
