@@ -53,7 +53,7 @@ Public Class CompanyTests
     <Fact>
     Public Sub ReadWithoutServerFails()
         Dim c As New cls_Company
-        c.ConectionString = "Data Source=127.0.0.1," & FreePort() & ";User ID=test;Password=test;Connect Timeout=2"
+        c.ConectionString = UnreachableConnectionString()
         Dim result As Boolean = True
         Dim messages As List(Of String) = Run(Sub() result = c.READ(1))
         Assert.StartsWith("会社情報の取得に失敗しました", messages(0))

@@ -117,7 +117,7 @@ Public Class DialogTests
     <Fact>
     Public Sub UnreachableServerGivesMessagesAndNoData()
         Dim dialog As New EstimateSerch
-        dialog.ConnectionString = "Data Source=127.0.0.1," & FreePort() & ";User ID=test;Password=test;Connect Timeout=2"
+        dialog.ConnectionString = UnreachableConnectionString()
         dialog.会社CD = 1
         Dim messages As List(Of String) = Run(AddressOf dialog.ShowDialog, Sub(f) Click(f, "btn_閉じる"))
         Assert.Equal({"会社情報の取得に失敗しました", "動作条件情報の取得に失敗しました", "データの取得に失敗しました"}, messages.Select(Function(m) m.Split("。"c)(0)))

@@ -39,11 +39,16 @@ Module TestServer
         File.Delete(m_Database)
     End Sub
 
-    Public Function FreePort() As Integer
+    Private Function FreePort() As Integer
         Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         listener.Start()
         FreePort = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
         listener.Stop()
+    End Function
+
+    ' A connection string for a loopback port where nothing listens.
+    Public Function UnreachableConnectionString() As String
+        Return "Data Source=127.0.0.1," & FreePort() & ";User ID=test;Password=test;Connect Timeout=2"
     End Function
 
     Private Sub Start()

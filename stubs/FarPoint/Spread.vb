@@ -529,8 +529,9 @@ Namespace FarPoint.Win.Spread
             Invalidate()
         End Sub
 
-        ' Visible rows in display order: the frozen ones, then the others from the scroll position.
-        Private Function ShownRows() As List(Of Integer)
+        ' Visible rows in display order with their tops: the frozen ones, then the others from the
+        ' scroll position.
+        Private Function ShownRows() As List(Of KeyValuePair(Of Integer, Single))
             Dim sh As SheetView = ActiveSheet
             Dim frozen As New List(Of Integer)
             Dim others As New List(Of Integer)
@@ -548,20 +549,23 @@ Namespace FarPoint.Win.Spread
             m_VScroll.Maximum = Math.Max(0, others.Count - 1)
             m_VScroll.LargeChange = 1
             Dim first As Integer = If(m_VScroll.Visible, m_VScroll.Value, 0)
-            frozen.AddRange(others.Skip(first))
-            Return frozen
+            Dim shown As New List(Of KeyValuePair(Of Integer, Single))
+            Dim y As Single = 0
+            For Each r As Integer In frozen.Concat(others.Skip(first))
+                shown.Add(New KeyValuePair(Of Integer, Single)(r, y))
+                y += sh.RowList(r).Height
+            Next
+            Return shown
         End Function
 
         ' The row and column at a point, or -1.
         Private Sub HitTest(ByVal pt As Point, ByRef row As Integer, ByRef column As Integer)
             Dim sh As SheetView = ActiveSheet
-            Dim y As Single = 0
             Dim x As Single = 0
             row = -1
             column = -1
-            For Each r As Integer In ShownRows()
-                If pt.Y >= y AndAlso pt.Y < y + sh.RowList(r).Height Then row = r
-                y += sh.RowList(r).Height
+            For Each s As KeyValuePair(Of Integer, Single) In ShownRows()
+                If pt.Y >= s.Value AndAlso pt.Y < s.Value + sh.RowList(s.Key).Height Then row = s.Key
             Next
             For c As Integer = 0 To sh.ColumnCount - 1
                 If pt.X >= x AndAlso pt.X < x + sh.ColumnList(c).Width Then column = c
@@ -574,8 +578,9 @@ Namespace FarPoint.Win.Spread
             Dim sh As SheetView = ActiveSheet
             If sh Is Nothing Then Return
             Dim g As Graphics = e.Graphics
-            Dim y As Single = 0
-            For Each r As Integer In ShownRows()
+            For Each s As KeyValuePair(Of Integer, Single) In ShownRows()
+                Dim r As Integer = s.Key
+                Dim y As Single = s.Value
                 Dim rw As Row = sh.RowList(r)
                 Dim active As Boolean = (r = sh.ActiveRowIndex AndAlso sh.OperationMode = OperationMode.RowMode)
                 Dim x As Single = 0
@@ -599,7 +604,6 @@ Namespace FarPoint.Win.Spread
                     x += col.Width
                 Next
                 If rw.Border IsNot Nothing Then rw.Border.Paint(g, New Rectangle(0, CInt(y), CInt(x), CInt(rw.Height)))
-                y += rw.Height
             Next
         End Sub
 
@@ -653,12 +657,8 @@ Namespace FarPoint.Win.Spread
             If r < 0 OrElse r >= sh.RowCount Then Return False
             sh.ActiveRowIndex = r
             If m_VScroll.Visible AndAlso r >= sh.FrozenRowCount Then
-                Dim shown As List(Of Integer) = ShownRows()
-                Dim y As Single = 0
-                For Each s As Integer In shown.TakeWhile(Function(i) i <> r)
-                    y += sh.RowList(s).Height
-                Next
-                If Not shown.Contains(r) OrElse y + sh.RowList(r).Height > ClientSize.Height Then
+                Dim shown As List(Of KeyValuePair(Of Integer, Single)) = ShownRows().Where(Function(s) s.Key = r).ToList()
+                If shown.Count = 0 OrElse shown(0).Value + sh.RowList(r).Height > ClientSize.Height Then
                     m_VScroll.Value = Math.Max(0, Math.Min(m_VScroll.Maximum, m_VScroll.Value + direction))
                 End If
             End If
