@@ -207,14 +207,19 @@ Public Class cls_Company
                 If System.IO.Directory.Exists(m_Local.str会社印PathName) = False Then
                     System.IO.Directory.CreateDirectory(m_Local.str会社印PathName)
                 End If
-                ' A file name is kept only when the file exists. Otherwise the field keeps its
-                ' earlier value, which is "" after New.
+                ' A file name is kept only when the file exists. Otherwise the field is "".
                 If m_clsICF.IsFileExists(m_Local.strロゴPathName, dr("画像FILE1").ToString) Then
                     m_Local.strロゴFileName = dr("画像FILE1").ToString
+                Else
+                    m_Local.strロゴFileName = ""
                 End If
                 If m_clsICF.IsFileExists(m_Local.str会社印PathName, dr("画像FILE2").ToString) Then
                     m_Local.str会社印FileName = dr("画像FILE2").ToString
+                Else
+                    m_Local.str会社印FileName = ""
                 End If
+            Else
+                blj結果 = False
             End If
 
             dr.Close()
@@ -223,6 +228,7 @@ Public Class cls_Company
             cn.Dispose()
         Catch ex As Exception
             MsgBox("会社情報の取得に失敗しました。[" & ex.Message & "]", MsgBoxStyle.Information, "会社情報取得エラー")
+            cn.Dispose()
             blj結果 = False
         End Try
 
@@ -261,6 +267,7 @@ Public Class cls_Company
             cn2.Dispose()
         Catch ex As Exception
             MsgBox("動作条件情報の取得に失敗しました。[" & ex.Message & "]", MsgBoxStyle.Information, "動作条件情報取得エラー")
+            cn2.Dispose()
             blj結果 = False
         End Try
 
@@ -307,7 +314,7 @@ Public Class cls_Company
     ''' The stored column holds the last number issued. Is_発番Rec reads it and adds 1, and the UPDATE
     ''' or INSERT below writes that value back on the same connection and transaction. The value
     ''' returned is the one now stored. For example, a stored 41 returns 42, and a missing row
-    ''' returns 1.
+    ''' returns 1. When the read or the write fails, nothing is stored and 0 is returned.
     ''' </summary>
     Public Function Get_発番(ByVal int年度 As Integer, ByVal intType As 発番種類) As Integer
         Dim dbTran As System.Data.SqlClient.SqlTransaction      'トランザクション
@@ -351,17 +358,22 @@ Public Class cls_Company
 
         Dim cm As New System.Data.SqlClient.SqlCommand(strSQL, cn, dbTran)
         Try
-            cm.ExecuteNonQuery()
+            If int発番 <> 0 Then cm.ExecuteNonQuery()
             cm.Dispose()
         Catch ex As Exception
             MsgBox("会社情報の取得に失敗しました。[" & ex.Message & "]", MsgBoxStyle.Information, "会社情報取得エラー")
+            int発番 = 0
         End Try
 
 
         '----------------------------------------------------------------------------
-        'トランザクションのコミット(DBの確定)
+        'トランザクションのコミット(DBの確定)、失敗時はロールバック
         '----------------------------------------------------------------------------
-        dbTran.Commit()
+        If int発番 = 0 Then
+            dbTran.Rollback()
+        Else
+            dbTran.Commit()
+        End If
         dbTran.Dispose()
 
         cn.Close()
@@ -375,7 +387,7 @@ Public Class cls_Company
         Dim ret As Boolean                                      '関数リターン
         Dim strSQL As String = ""                               'SQL文
 
-        Dim dr As System.Data.SqlClient.SqlDataReader   'データリーダー
+        Dim dr As System.Data.SqlClient.SqlDataReader = Nothing   'データリーダー
         Dim arrcol() As String = {"", "売上No", "入金No", "仕入No", "支払No", "在庫No", "預在庫No", "見積No", "受注No", "発注No", "画像No"}
 
         '初期化
@@ -385,7 +397,7 @@ Public Class cls_Company
 
         strSQL += " SELECT " & arrcol(intType)
         strSQL += " FROM "
-        strSQL += " S_02_発番 "
+        strSQL += " S_02_発番 WITH (UPDLOCK, HOLDLOCK) "
         strSQL += " WHERE"
         strSQL += " 会社CD=" & m_Local.int会社CD
         strSQL += " AND 年度=" & int年度
@@ -404,6 +416,8 @@ Public Class cls_Company
             cm.Dispose()
         Catch ex As Exception
             MsgBox("発番情報の取得に失敗しました。[" & ex.Message & "]", MsgBoxStyle.Information, "発番情報取得エラー")
+            If dr IsNot Nothing Then dr.Close()
+            int発番 = 0
         End Try
 
         Is_発番Rec = ret   'True:発番レコードがある False:無い

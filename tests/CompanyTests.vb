@@ -51,6 +51,30 @@ Public Class CompanyTests
     End Sub
 
     <Fact>
+    Public Sub NumberingThatFailsIssuesNoNumber()
+        Dim c As cls_Company = Company(1)
+        Dim numbers As New List(Of Integer)
+        ' Year 1999 rejects the update; in year 1998 the last number is the largest Integer.
+        Dim messages As List(Of String) = Run(Sub() numbers.AddRange({c.Get_発番(1999, cls_Company.発番種類.見積), c.Get_発番(1998, cls_Company.発番種類.見積)}))
+        Assert.Equal({0, 0}, numbers)
+        Assert.Equal(2, messages.Count)
+    End Sub
+
+    <Fact>
+    Public Sub NumbersAskedAtOnceDiffer()
+        Dim numbers As New Concurrent.ConcurrentBag(Of Integer)
+        Dim clients As Threading.Thread() = {Company(1), Company(1)}.Select(Function(c) New Threading.Thread(
+            Sub()
+                For i As Integer = 1 To 10
+                    numbers.Add(c.Get_発番(2040, cls_Company.発番種類.受注))
+                Next
+            End Sub) With {.IsBackground = True}).ToArray()
+        Array.ForEach(clients, Sub(t) t.Start())
+        Assert.True(clients.All(Function(t) t.Join(60000)))
+        Assert.Equal(Enumerable.Range(1, 20), numbers.OrderBy(Function(n) n))
+    End Sub
+
+    <Fact>
     Public Sub ReadWithoutServerFails()
         Dim c As New cls_Company
         c.ConectionString = UnreachableConnectionString()

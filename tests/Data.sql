@@ -15,3 +15,6 @@ INSERT INTO D_07_見積 VALUES
  (1, 90, CAST(strftime('%Y', 'now') AS INTEGER) - 1, CAST((CAST(strftime('%Y', 'now') AS INTEGER) - 1) || '1201' AS INTEGER), '去年商事', 'キョネンショウジ', 1, 1, 1, 0),
  (2, 105, CAST(strftime('%Y', 'now') AS INTEGER), CAST(strftime('%Y', 'now') || '0101' AS INTEGER), '他社商事', 'タシャショウジ', 1, 1, 1, 0);
 INSERT INTO S_02_発番 (会社CD, 年度, 見積No) VALUES (1, 2000, 41);
+-- Year 1999 rejects a new number, as a constraint would; in year 1998 the last number is the largest Integer.
+INSERT INTO S_02_発番 (会社CD, 年度, 見積No) VALUES (1, 1999, 5), (1, 1998, 2147483647);
+CREATE TRIGGER 発番_拒否 BEFORE UPDATE ON S_02_発番 WHEN NEW.年度 = 1999 BEGIN SELECT RAISE(ABORT, 'rejected'); END;
