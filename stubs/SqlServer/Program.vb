@@ -43,9 +43,9 @@ Module Program
     ' T-SQL that SQLite can't parse. A table read WITH (UPDLOCK...) first takes SQLite's write lock,
     ' with a delete of no rows, so that a second such read waits until the first transaction ends.
     Private Function Translate(ByVal sql As String) As String
-        Dim locked As RegularExpressions.Match = RegularExpressions.Regex.Match(sql, "(\w+)\s+WITH\s*\(\s*UPDLOCK[^)]*\)", RegularExpressions.RegexOptions.IgnoreCase)
+        Dim locked As RegularExpressions.Match = RegularExpressions.Regex.Match(sql, "(\w+)(\s+WITH\s*\(\s*UPDLOCK[^)]*\))", RegularExpressions.RegexOptions.IgnoreCase)
         If locked.Success Then
-            sql = "DELETE FROM " & locked.Groups(1).Value & " WHERE 0; " & sql.Remove(locked.Index, locked.Length).Insert(locked.Index, locked.Groups(1).Value)
+            sql = "DELETE FROM " & locked.Groups(1).Value & " WHERE 0; " & sql.Remove(locked.Groups(2).Index, locked.Groups(2).Length)
         End If
         Return RegularExpressions.Regex.Replace(sql, "\bIsNull\s*\(", "IFNULL(", RegularExpressions.RegexOptions.IgnoreCase)
     End Function
