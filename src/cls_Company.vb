@@ -93,31 +93,29 @@ Public Class cls_Company
 
     Public ReadOnly Property 画像PATH(ByVal Index As En画像PATH) As String
         Get
-            Dim strPATH As String = ""
             Select Case Index
-                Case 1
-                    ' An empty name gives "" rather than a partial path. The Case values follow
-                    ' the En画像PATH numbers.
+                Case En画像PATH.PATHロゴ
+                    ' An empty name gives "" rather than a partial path.
                     If m_Local.strロゴPathName.Trim <> "" Then
                         Return m_Local.strロゴPathName
 
                     End If
-                Case 2
+                Case En画像PATH.PATH_FileName_ロゴ
                     If m_Local.strロゴFileName.Trim <> "" Then
                         ' The full path is the folder plus the file name, for example "…\ロゴIMG\" &
                         ' "logo.png".
                         Return m_Local.strロゴPathName & m_Local.strロゴFileName
                     End If
-                Case 3
+                Case En画像PATH.PATH会社印
                     If m_Local.str会社印PathName.Trim <> "" Then
                         Return m_Local.str会社印PathName
                     End If
-                Case 4
+                Case En画像PATH.PATH_FileName_会社印
                     If m_Local.str会社印FileName.Trim <> "" Then
                         Return m_Local.str会社印PathName & m_Local.str会社印FileName
                     End If
             End Select
-            Return strPATH
+            Return ""
         End Get
     End Property
 
@@ -130,11 +128,11 @@ Public Class cls_Company
         Get
             Dim strPATH As String = String.Empty
             Select Case Index
-                Case 1
+                Case En画像.PATHロゴ
                     If m_Local.strロゴFileName.Trim <> "" Then
                         strPATH = m_Local.strロゴPathName & m_Local.strロゴFileName
                     End If
-                Case 2
+                Case En画像.PATH会社印
                     If m_Local.str会社印FileName.Trim <> "" Then
                         strPATH = m_Local.str会社印PathName & m_Local.str会社印FileName
                     End If
