@@ -75,7 +75,7 @@ Friend Class Dia_見積検索
     '----------------------------------------------------
     '   ローカル 構造体
     '----------------------------------------------------
-    Private Structure STRUCT_LOCA
+    Private Structure STRUCT_LOCAL
         Dim int会社CD As Integer
         Dim strAppTitle As String
         Dim strConnectionString As String
@@ -89,7 +89,7 @@ Friend Class Dia_見積検索
     Private m_clsICF As New cls_PelnotraCommonFunction
     Private m_clsCMP As New cls_Company
 
-    Private m_Local As STRUCT_LOCA
+    Private m_Local As STRUCT_LOCAL
 
     '----------------------------------------------------
     '   フォーム初期化

@@ -73,17 +73,17 @@ Public Class EstimateSerch
 
     Public Sub ShowDialog()
 
-        Dim dblError As Boolean = False
+        Dim blnError As Boolean = False
 
         ' The Nothing test must come first, because the ElseIf calls Trim on the connection
         ' string, which would throw on Nothing.
         If IsNothing(m_ConnectionString) Or IsNothing(m_会社CD) Then
-            dblError = True
+            blnError = True
         ElseIf m_ConnectionString.Trim.Length = 0 Or m_会社CD.ToString.Length = 0 Then
-            dblError = True
+            blnError = True
         End If
 
-        If dblError Then
+        If blnError Then
             MsgBox("未設定のパラメータがあります", vbCritical, "起動エラー - " & m_AppTitle)
             ' 見積No keeps any earlier result, so only 確定 shows whether this call selected
             ' something.

@@ -162,7 +162,7 @@ Public Class cls_Company
 
     Public Function READ(ByVal int会社CD As Integer) As Boolean
 
-        Dim blj結果 As Boolean = True   '関数リターン
+        Dim bln結果 As Boolean = True   '関数リターン
         m_Local.int会社CD = int会社CD
         Dim strSQL As String = ""       'SQL文
 
@@ -217,7 +217,7 @@ Public Class cls_Company
                     m_Local.str会社印FileName = ""
                 End If
             Else
-                blj結果 = False
+                bln結果 = False
             End If
 
             dr.Close()
@@ -227,7 +227,7 @@ Public Class cls_Company
         Catch ex As Exception
             MsgBox("会社情報の取得に失敗しました。[" & ex.Message & "]", MsgBoxStyle.Information, "会社情報取得エラー")
             cn.Dispose()
-            blj結果 = False
+            bln結果 = False
         End Try
 
         ' Only the flags are reset. A condition with no row in M_91 reads as False, while its 条件値
@@ -266,10 +266,10 @@ Public Class cls_Company
         Catch ex As Exception
             MsgBox("動作条件情報の取得に失敗しました。[" & ex.Message & "]", MsgBoxStyle.Information, "動作条件情報取得エラー")
             cn2.Dispose()
-            blj結果 = False
+            bln結果 = False
         End Try
 
-        Return blj結果  '検索結果
+        Return bln結果  '検索結果
 
     End Function
 
